@@ -74,13 +74,15 @@ Public Class CutSettings
     End Function
 
     ''' <summary>
-    ''' Writes the grouping, preferred and waste factors onto Target, which must not be Nothing.
+    ''' Writes every setting onto Target, which must not be Nothing.
     ''' </summary>
     Public Sub CopyTo(ByVal Target As CutSettings)
         With Target
             .GroupingFactor = m_groupingFactor
             .PreferredFactor = m_preferredFactor
             .WasteFactor = m_wasteFactor
+            .CutWidth = m_CutWidth
+            .MinOffCutLength = m_MinOffCut
         End With
     End Sub
 

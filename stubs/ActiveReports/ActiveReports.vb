@@ -10,28 +10,10 @@ Public Class ActiveReport
     ''' <summary>The lines a page holds above its page footer.</summary>
     Public Const PageLines As Integer = 60
     Public Event FetchData(ByVal sender As Object, ByVal eArgs As FetchEventArgs)
-    Private m_Sections As New Dictionary(Of String, Section)
-    Private m_PageNumber As Integer
-    Private m_Document As Global.DataDynamics.ActiveReports.Document.Document
+    Public ReadOnly Sections As New Dictionary(Of String, Section)
+    Public PageNumber As Integer
+    Public Document As Global.DataDynamics.ActiveReports.Document.Document
     Private m_Page As List(Of String)
-
-    Public ReadOnly Property Sections() As Dictionary(Of String, Section)
-        Get
-            Return m_Sections
-        End Get
-    End Property
-
-    Public ReadOnly Property PageNumber() As Integer
-        Get
-            Return m_PageNumber
-        End Get
-    End Property
-
-    Public ReadOnly Property Document() As Global.DataDynamics.ActiveReports.Document.Document
-        Get
-            Return m_Document
-        End Get
-    End Property
 
     ''' <summary>
     ''' Reads the embedded resource ResourceName of ReportType's assembly and builds its sections and
@@ -51,7 +33,7 @@ Public Class ActiveReport
                 If ControlElement.Attribute("Text") IsNot Nothing Then Control.Text = ControlElement.Attribute("Text").Value
                 NewSection.Controls.Add(Control)
             Next
-            m_Sections.Add(SectionElement.Name.LocalName, NewSection)
+            Sections.Add(SectionElement.Name.LocalName, NewSection)
         Next
     End Sub
 
@@ -65,8 +47,8 @@ Public Class ActiveReport
     ''' footer, with a page header atop each page and a page footer below it.
     ''' </summary>
     Public Sub Run()
-        m_Document = New Global.DataDynamics.ActiveReports.Document.Document
-        m_PageNumber = 0
+        Document = New Global.DataDynamics.ActiveReports.Document.Document
+        PageNumber = 0
         NewPage()
         Place(Render("ReportHeader"))
         Do
@@ -80,7 +62,7 @@ Public Class ActiveReport
     End Sub
 
     Private Sub NewPage()
-        m_PageNumber += 1
+        PageNumber += 1
         m_Page = Render("PageHeader")
     End Sub
 
@@ -95,7 +77,7 @@ Public Class ActiveReport
 
     Private Sub EndPage()
         m_Page.AddRange(Render("PageFooter"))
-        m_Document.Pages.Add(m_Page)
+        Document.Pages.Add(m_Page)
     End Sub
 
     ''' <summary>
@@ -104,8 +86,8 @@ Public Class ActiveReport
     ''' </summary>
     Private Function Render(ByVal SectionName As String) As List(Of String)
         Dim Lines As New List(Of String)
-        If Not m_Sections.ContainsKey(SectionName) Then Return Lines
-        Dim Section As Section = m_Sections.Item(SectionName)
+        If Not Sections.ContainsKey(SectionName) Then Return Lines
+        Dim Section As Section = Sections.Item(SectionName)
         Section.OnFormat()
         If Not Section.Visible Then Return Lines
         For Each Row In Section.Controls.Where(Function(C) C.Visible).OrderBy(Function(C) C.Left).GroupBy(Function(C) C.Top).OrderBy(Function(R) R.Key)
