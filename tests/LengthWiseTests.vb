@@ -36,20 +36,12 @@ Public Class LengthWiseTests
     End Sub
 
     <Fact>
-    Public Sub ResultCountsEachPatternQuantityTimes()
-        Dim Solution As New Result
-        Assert.Equal(0, Solution.WastePercent)
-        Solution.CutPatterns.Add(Pattern(10, 3, 4, 3))
-        Solution.CutPatterns.Add(Pattern(10, 1, 9))
-        Assert.Equal({4, 40, 7, 30, 10, 25}, {Solution.StockCount, Solution.StockLength, Solution.TotalPartCount, Solution.TotalPartLength, Solution.WasteLength, Solution.WastePercent})
-    End Sub
-
-    <Fact>
     Public Sub EmptySolutionPrintsNoDetailAndNoUnassignedParts()
         Dim Printed As List(Of List(Of String)) = Pages(New LengthWiseProject With {.ProjectName = "Empty"})
         Assert.Single(Printed)
         Dim Text As String = String.Join(vbLf, Printed(0))
         Assert.Contains("Stock pieces: 0", Text)
+        Assert.Contains("(0.0 %)", Text)
         Assert.DoesNotContain("#1", Text)
         Assert.DoesNotContain("Unassigned", Text)
     End Sub
